@@ -118,7 +118,8 @@ Public Class frmLabel
             Dim label As FlexFlow.Label = LabelMgr.GetLabel(LabelName)
             ' Label type codes used below are 1 for the unit, 2 for the package under "Label", 3
             ' for the package under "Label2" and 8 for the material unit. A name that is not found
-            ' falls back to 1. Any other type builds no XML and leaves m_Print as it was.
+            ' falls back to 1. Any other type builds no XML and leaves m_Print False.
+            m_Print = False
             If Not label Is Nothing Then
                 m_LabelType = CInt(label.LabelType)
             Else
@@ -276,6 +277,7 @@ Public Class frmLabel
                             PrintLabel = PrintLabelSN(False, Unit)
                             PrintLabel = PrintLabelSN(True, , Unit.GetChildren())
                         ElseIf Unit.Panel.SerialNumber = Unit.SerialNumber Then
+                            PrintLabel = PrintLabelSN(False, Unit)
                             PrintLabel = PrintLabelSN(True, , Unit.GetChildren())
                         Else
                             m_oErrForm.RaiseError(1090002, "", "")
@@ -650,8 +652,10 @@ Public Class frmLabel
                 Try
                     'Check the Labels on Ebom live
                     Me.m_PrintInforHT.Add(nameKey, label)
+                    m_Printer = Task.GetSetting("PRINTERNAME")
                     GetLabelSetting(label)
                     DoPrint(label)
+                    If Not m_Print Then Throw New Exception("break")
 
                     m_PrintInforHT.Remove(nameKey)
                     m_PrintInforHT.Remove("AddCounter")
