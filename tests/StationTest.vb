@@ -16,7 +16,7 @@ Public MustInherit Class StationTest
         Console.SetOut(m_Output)
     End Sub
 
-    Public Sub Dispose() Implements IDisposable.Dispose
+    Public Overridable Sub Dispose() Implements IDisposable.Dispose
         Console.SetOut(m_Console)
     End Sub
 
