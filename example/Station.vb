@@ -1,7 +1,7 @@
 ' The station's part, and no more: "reprint" opens the Reprint Label window; a unit or material-unit
 ' serial is put in context (a unit with its package as "Label" and that package's parent as
 ' "Label2"), then each label task of its route runs through a new frmLabel.
-Module Station
+Public Module Station
     Sub Main(ByVal args() As String)
         If args.Length = 0 Then
             Console.WriteLine("usage: Station.exe reprint | Station.exe SERIALNUMBER")

@@ -4,7 +4,7 @@ Public Class LabelTaskTests
 
     <Fact>
     Public Sub UnitLabelPrintsForTheUnitInContextWithTheTaskSettings()
-        RunLabelTasks("U1")
+        Station.Main({"U1"})
         Dim print As String = Assert.Single(Lines("PRINT"))
         Assert.StartsWith("PRINT printer=PRN-OVR station=ST-1 addCounter=True moreCarat=False useCustomDLL=True customDLL=CUSTOM <LABEL NAME=""UNIT-LBL""", print)
         Assert.Contains("<UNIT SERIALNUMBER=""U1""><PART PARTNUMBER=""P-UNIT"">", print)
