@@ -157,8 +157,7 @@ Public Class LabelTaskTests
             UtilityMgr.AddCustomData("PRINTPANELSERIALNUMBER", units)
         End If
         RunLabelTasks(panel)
-        Dim printed As String() = Array.ConvertAll(Lines("PRINT"), Function(line) Text.RegularExpressions.Regex.Match(line, "SERIALNUMBER=""([^""]+)""").Groups(1).Value)
-        Assert.Equal(expected, String.Join(" ", printed))
+        Assert.Equal(expected, SerialNumbers(Lines("PRINT")))
         Assert.All(Lines("PRINT"), Sub(line) Assert.Contains("<LABEL NAME=""OTHER-LBL""", line))
     End Sub
 

@@ -132,8 +132,8 @@ Public Class ReprintTests
         Enter("txtSerialNumber", "PANEL-1")
         WhenDialogOpens(answer)
         Click("cmdPrint")
-        Assert.Equal(expected, String.Join(" ", Array.ConvertAll(Lines("LOG"), Function(line) Text.RegularExpressions.Regex.Match(line, "SERIALNUMBER=""([^""]+)""").Groups(1).Value)))
-        Assert.Equal(expected.Split(" "c).Length, Lines("PRINT").Length)
+        Assert.Equal(expected, SerialNumbers(Lines("LOG")))
+        Assert.Equal(expected, SerialNumbers(Lines("PRINT")))
         Assert.Contains("MESSAGE Reprint Label completed", Output)
     End Sub
 

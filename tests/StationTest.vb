@@ -31,6 +31,11 @@ Public MustInherit Class StationTest
         Return Array.FindAll(Output.Split({vbCrLf, vbLf}, StringSplitOptions.RemoveEmptyEntries), Function(line) line.StartsWith(word & " "))
     End Function
 
+    ''' <summary>The first SERIALNUMBER of each line, joined by spaces.</summary>
+    Protected Shared Function SerialNumbers(ByVal found As String()) As String
+        Return String.Join(" ", Array.ConvertAll(found, Function(line) Text.RegularExpressions.Regex.Match(line, "SERIALNUMBER=""([^""]+)""").Groups(1).Value))
+    End Function
+
     ''' <summary>Changes one column of the rows of a table whose key column holds the key.</summary>
     Protected Shared Sub SetData(ByVal table As String, ByVal keyColumn As String, ByVal key As String, ByVal column As String, ByVal value As String)
         For Each row As DataRow In DataStore.Data.Tables(table).Select(keyColumn & " = '" & key & "'")
