@@ -655,7 +655,6 @@ Public Class frmLabel
                     m_Printer = Task.GetSetting("PRINTERNAME")
                     GetLabelSetting(label)
                     DoPrint(label)
-                    If Not m_Print Then Throw New Exception("break")
 
                     m_PrintInforHT.Remove(nameKey)
                     m_PrintInforHT.Remove("AddCounter")

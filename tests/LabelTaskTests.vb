@@ -181,11 +181,13 @@ Public Class LabelTaskTests
     End Sub
 
     <Fact>
-    Public Sub EbomStopsAtTheFirstLabelThatFails()
+    Public Sub EbomReportsALabelThatFailsAndPrintsTheRestOnce()
         SetTaskSetting("3", "LABELFAMILY", "8")
         RunLabelTasks("F1")
-        Assert.Contains("<LABEL NAME=""FAM-A""", Assert.Single(Lines("PRINT")))
+        Dim prints As String() = Lines("PRINT")
+        Assert.Equal(2, prints.Length)
+        Assert.Contains("<LABEL NAME=""FAM-A"" TYPE=""1""><UNIT SERIALNUMBER=""F1"">", prints(0))
+        Assert.Contains("<LABEL NAME=""FAM-C"" TYPE=""1""><UNIT SERIALNUMBER=""F1"">", prints(1))
         Assert.Contains("MESSAGE Label FAM-B is not defined.", Output)
-        Assert.DoesNotContain("FAM-C", Output)
     End Sub
 End Class
