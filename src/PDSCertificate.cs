@@ -86,8 +86,14 @@ namespace Label
             g.DrawImage(resetImg, 0, 0, 394, 590);
 
             Font font = new Font("微软雅黑", 14, FontStyle.Regular);
-            // The "copy" mark is drawn on every page regardless of CopyFlag.
-            g.DrawString("副本", font, drawBrush, new Point(10, 10));
+            // The "copy" mark is drawn only when CopyFlag is set.
+            if (CopyFlag)
+                g.DrawString("副本", font, drawBrush, new Point(10, 10));
+
+            font.Dispose();
+            resetImg.Dispose();
+            drawPen.Dispose();
+            drawBrush.Dispose();
         }
 
         /// <summary>
@@ -145,6 +151,9 @@ namespace Label
             // With PrintToFile set, output goes to this combined path instead of paper.
             pd.PrinterSettings.PrintFileName = System.IO.Path.Combine(filePath, fileName);
             pd.PrinterSettings.PrintToFile = true;
+            // The page is routed through the built-in Windows PDF printer, which must be installed
+            // for this overload to work; it is chosen first so that its own paper sizes are searched.
+            pd.DefaultPageSettings.PrinterSettings.PrinterName = "Microsoft Print to PDF";
 
             PrinterSettings.PaperSizeCollection pscers = pd.PrinterSettings.PaperSizes;
             foreach (System.Drawing.Printing.PaperSize pr in pscers)
@@ -157,9 +166,6 @@ namespace Label
                 }
             }
 
-            // The page is routed through the built-in Windows PDF printer, which must be installed
-            // for this overload to work.
-            pd.DefaultPageSettings.PrinterSettings.PrinterName = "Microsoft Print to PDF";
             pd.DefaultPageSettings.Landscape = false;
             pd.Print();
         }
@@ -186,6 +192,8 @@ namespace Label
             {
                 pd.Print();
             }
+            ppd.Dispose();
+            pd.Dispose();
         }
 
         /// <summary>
@@ -209,6 +217,8 @@ namespace Label
             {
                 pd.Print();
             }
+            ppd.Dispose();
+            pd.Dispose();
         }
 
         //绘制自适应大小字符串
@@ -236,6 +246,8 @@ namespace Label
                 Brush drawBrush = new SolidBrush(Color.Black);
                 Pen drawPen = new Pen(drawBrush, 1);
                 g.DrawRectangle(drawPen, (int)point.X, (int)point.Y, size.Width, size.Height);
+                drawPen.Dispose();
+                drawBrush.Dispose();
             }
 
             g.DrawString(str, font, Brushes.Black, rect, sf);
@@ -262,6 +274,8 @@ namespace Label
                 Brush drawBrush = new SolidBrush(Color.Black);
                 Pen drawPen = new Pen(drawBrush, 1);
                 g.DrawRectangle(drawPen, (int)point.X, (int)point.Y, size.Width, size.Height);
+                drawPen.Dispose();
+                drawBrush.Dispose();
             }
 
             g.DrawString(str, font, Brushes.Black, rect, sf);

@@ -174,6 +174,7 @@ namespace Label
             // The logo sits 3 units above the table top and inside the title row. It is drawn
             // before the title, so the centred title text overlaps it if the title becomes wide.
             g.DrawImage(img, tableX, tableY - 3, 60, 30);
+            img.Dispose();
 
             #endregion
 
@@ -187,6 +188,7 @@ namespace Label
             #endregion
 
             #region 文件编号
+            nfont.Dispose();
             nfont = new Font("宋体", 10, FontStyle.Regular);
             // stringFormat is one shared mutable object. Every later call uses whatever Alignment
             // was last set, so changing alignment here affects every following cell until it is
@@ -198,11 +200,12 @@ namespace Label
             tableY += rowTitle;
 
             #region 检定依据与产品执行标准
+            nfont.Dispose();
             nfont = new Font("宋体", 10, FontStyle.Regular);
             stringFormat.Alignment = StringAlignment.Near;
             // ExecutionStandard is inserted into both language lines. A null value is concatenated
             // as an empty string, which leaves only the fixed wording.
-            DrawAdaptiveString(g, "检定依据:JJG882-2019压力变送器检定规程。产品执行标准:"+ExecutionStandard+"。\nVerification basis: verification regulation of the pressure transmitter JJG882-2004\nExecutive Standard of the Product: "+ExecutionStandard, nfont,
+            DrawAdaptiveString(g, "检定依据:JJG882-2019压力变送器检定规程。产品执行标准:"+ExecutionStandard+"。\nVerification basis: verification regulation of the pressure transmitter JJG882-2019\nExecutive Standard of the Product: "+ExecutionStandard, nfont,
                 new PointF(tableX, tableY), new SizeF(itemWith, rowMember), stringFormat, false, 0);
             tableY += rowMember;
             DrawAdaptiveString(g, "使用计量标准：压力变送器检定装置(0～70)MPa 0.01 有效期至2023年7月4日。\nMeasurement standard: Calibrating device of pressure transmitter (0～70)MPa 0.01\nValid until July 4th,2023", nfont,
@@ -224,6 +227,7 @@ namespace Label
             int itemNOTestValueX = tableX + contractNOTitleWith + contractNOTestValueWith + itemNOTitleWith;
 
             // 标题
+            nfont.Dispose();
             nfont = new Font("宋体", 12, FontStyle.Regular);
             // Two-line bilingual labels use the 10 pt ffont. Single values use the 12 pt nfont,
             // which the fit loop shrinks when needed.
@@ -557,8 +561,14 @@ namespace Label
             {
                 Image imgs = new Bitmap(Resources.seal);
                 g.DrawImage(imgs, 500, 880,200,200);
+                imgs.Dispose();
             }
             #endregion
+
+            nfont.Dispose();
+            ffont.Dispose();
+            aPen.Dispose();
+            aBrush.Dispose();
         }
 
         public void Print()
@@ -613,6 +623,9 @@ namespace Label
             System.Drawing.Printing.PrintDocument pd = new System.Drawing.Printing.PrintDocument();
             pd.PrintPage += new System.Drawing.Printing.PrintPageEventHandler(pd_PrintPage);
 
+            //使用PDF虚拟打印机输出到文件
+            pd.DefaultPageSettings.PrinterSettings.PrinterName = @"Microsoft Print to PDF";
+
             //设置纸张大小，这里使用A4纸
             foreach (System.Drawing.Printing.PaperSize paperSize in pd.PrinterSettings.PaperSizes)
             {
@@ -623,8 +636,6 @@ namespace Label
                 }
             }
 
-            //使用PDF虚拟打印机输出到文件
-            pd.DefaultPageSettings.PrinterSettings.PrinterName = @"Microsoft Print to PDF";
             // The target path comes from Path.Combine, which throws on null arguments. The file's
             // extension is whatever fileName carries.
             pd.PrinterSettings.PrintFileName = Path.Combine(filePath,fileName);
@@ -674,6 +685,8 @@ namespace Label
             {
                 pd.Print();
             }
+            ppd.Dispose();
+            pd.Dispose();
         }
 
         public void PrintPreview(string printerName)
@@ -714,6 +727,8 @@ namespace Label
             {
                 pd.Print();
             }
+            ppd.Dispose();
+            pd.Dispose();
         }
 
         /// <summary>
@@ -752,6 +767,8 @@ namespace Label
                 Pen aPen = new Pen(aBrush, 1);
                 //  绘制单元格的四周边线
                 g.DrawRectangle(aPen, (int)point.X, (int)point.Y, size.Width, size.Height);
+                aPen.Dispose();
+                aBrush.Dispose();
             }
             g.DrawString(str, font, Brushes.Black, layoutRectangle, sf);
         }
@@ -780,6 +797,8 @@ namespace Label
                 Pen aPen = new Pen(aBrush, 1);
                 //  绘制单元格的四周边线
                 g.DrawRectangle(aPen, (int)point.X, (int)point.Y, size.Width, size.Height);
+                aPen.Dispose();
+                aBrush.Dispose();
             }
             g.DrawString(str, font, Brushes.Black, layoutRectangle, sf);
         }

@@ -242,6 +242,8 @@ Public Class frmLabel
                 End If
             End If
 
+            ' True unless a print below returns False.
+            PrintLabel = True
             If UtilityMgr.GetCustomData("PRINTPANELSERIALNUMBER") IsNot Nothing Then
                 serialUnits = CType(UtilityMgr.GetCustomData("PRINTPANELSERIALNUMBER"), UnitCollection)
 
@@ -314,8 +316,6 @@ Public Class frmLabel
 
             End If
 
-            PrintLabel = True
-
             ' In Ebom mode the form stays open between labels of the family. ShowSubForm closes it
             ' after the last one.
             If Not m_LabelFromEbom Then
@@ -337,8 +337,8 @@ Public Class frmLabel
             'Modified on 03/24
             m_LabelXML = LabelMgr.GetLabelInfo(LabelUnit, m_LabelName)
 
-            ' Printer "NONE", in any case, sends nothing, and the function then returns its
-            ' default False.
+            ' Printer "NONE", in any case, sends nothing and counts as done.
+            PrintLabelSN = True
             If m_Printer.ToUpper <> "NONE" Then
                 ffLabelPrinting.UseCustomLabelDLL = m_UseCustomLabelPrintingDLL
                 ffLabelPrinting.CustomLabelDLLName = m_CustomLabelPrintingDLL

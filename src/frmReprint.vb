@@ -141,6 +141,7 @@ Partial Public Class frmReprint
             x = 1
             i = 1
             DoPrintLabel = False
+            m_LabelXML = ""
 
             ' This check rejects typed label names that are not in the list.
             If Not modVariable.SearchComboBox(cboLabelName, cboLabelName.Text) Then
@@ -163,7 +164,7 @@ Partial Public Class frmReprint
             labelObj = LabelMgr.GetLabel(m_LabelName)
             If Not labelObj Is Nothing Then
                 ' Types 2 and 3 resolve a package, 8 a material unit, and 10 a production order.
-                ' Types 1 and below resolve a unit.
+                ' Types 1 and below resolve a unit. Any other type builds no XML and sends nothing.
                 If labelObj.LabelType > 1 Then
                     If labelObj.LabelType = 2 Or labelObj.LabelType = 3 Then
                         'check if package is valid or not
@@ -408,6 +409,7 @@ Partial Public Class frmReprint
 
         Try
             m_IsPackageSN = False
+            m_Package = Nothing
 
 
             ' Category 0 stations work with units or packages. Every other category is treated as
@@ -1046,6 +1048,9 @@ Partial Public Class frmReprint
 
                 Dim po As ProductionOrder = Nothing
                 Dim bIsCompletedPO As Boolean = False
+                ' PrintConfigLabel clears both boxes, so the LOT log reads them from here.
+                Dim serialNumber As String = txtSN.Text.Trim
+                Dim remark As String = txtConfigRemark.Text.Trim
                 ' Both flags are reset per click because CheckProcessManufacturingPO only ever
                 ' sets its flag to True and never back to False.
                 m_IsReprintSuccesful = False
@@ -1087,8 +1092,8 @@ Partial Public Class frmReprint
                     action.AddAttribute("ADDCOUNTER", m_AddCounter)
                     action.AddAttribute("MORECARAT", m_MoreCarat)
                     action.AddAttribute("CUSTOMLABELDLL", m_CustomDLLName)
-                    action.AddAttribute("COMMENT", txtConfigRemark.Text.Trim)
-                    action.AddAttribute("SERIALNUMBER", txtSN.Text.Trim)
+                    action.AddAttribute("COMMENT", remark)
+                    action.AddAttribute("SERIALNUMBER", serialNumber)
                     action.AddAttribute("LABELNAME", m_LabelName)
                     action.AddAttribute("USECUSTOMLABELDLL", CStr(m_UseCustomDLL))
                     action.AddAttribute("PRINTERNAME", m_PrinterName)

@@ -62,7 +62,7 @@ Public Class ReprintTests
     Public Sub OpeningShowsCaptionsEveryLabelAndDefaultPrinting()
         Assert.Equal("Reprint Label", m_Form.Text)
         Assert.Equal("Label Name", Find(Of Control)("lblLabelName").Text)
-        Assert.Equal({"UNIT-LBL", "OTHER-LBL", "BOX-LBL", "PALLET-LBL", "MAT-LBL", "PO-LBL", "FAM-A", "FAM-C"}, Find(Of ComboBox)("cboLabelName").Items.Cast(Of String))
+        Assert.Equal({"UNIT-LBL", "OTHER-LBL", "BOX-LBL", "PALLET-LBL", "MAT-LBL", "PO-LBL", "FAM-A", "FAM-C", "ODD-LBL"}, Find(Of ComboBox)("cboLabelName").Items.Cast(Of String))
         Assert.True(Find(Of Control)("grpBoxDefaultPrint").Visible)
         Assert.False(Find(Of Control)("grpBoxConfigPrint").Visible)
     End Sub
@@ -126,9 +126,11 @@ Public Class ReprintTests
     End Sub
 
     <Theory>
-    <InlineData("Yes", "PANEL-1 B1 B2")>
-    <InlineData("No", "PANEL-1")>
-    Public Sub PrintOffersThePanelsBoards(ByVal answer As String, ByVal expected As String)
+    <InlineData("Yes", "", "PANEL-1 B1 B2")>
+    <InlineData("No", "", "PANEL-1")>
+    <InlineData("Yes", "BOX-1", "PANEL-1 B1 B2")>
+    Public Sub PrintOffersThePanelsBoards(ByVal answer As String, ByVal scannedBefore As String, ByVal expected As String)
+        If scannedBefore <> "" Then Enter("txtSerialNumber", scannedBefore)
         Enter("txtSerialNumber", "PANEL-1")
         WhenDialogOpens(answer)
         Click("cmdPrint")
@@ -171,6 +173,10 @@ Public Class ReprintTests
         Assert.StartsWith("LOG UNT-REPRINT employee= <REPRINT SERIALNUMBER=""U1"" LABELNAME=""UNIT-LBL"" PRINTERNAME=""PRN-X""", Assert.Single(Lines("LOG")))
         Assert.Contains("MESSAGE Reprint Label completed", Output)
         Assert.Equal("", Find(Of Control)("txtSN").Text)
+        ' A label of a type that builds no XML sends nothing, not the last label's XML again.
+        ConfigurePrint("ODD-LBL")
+        Enter("txtSN", "U1")
+        Assert.Single(Lines("PRINT"))
     End Sub
 
     <Theory>
@@ -204,6 +210,7 @@ Public Class ReprintTests
         Assert.True(Find(Of Control)("pnlNoOfLabel").Visible)
         Assert.Equal("Production Order", Find(Of Control)("lblUSN").Text)
         Enter("txtSN", "PO-ACTIVE")
+        Find(Of Control)("txtConfigRemark").Text = "torn"
         Assert.Empty(Lines("PRINT"))
         Dim started As Date = Now
         Enter("txtNoOfLabel", "3")
@@ -211,7 +218,9 @@ Public Class ReprintTests
         Dim prints As String() = Lines("PRINT")
         Assert.Equal(3, prints.Length)
         Assert.All(prints, Sub(print) Assert.Contains("<LABEL NAME=""PO-LBL"" TYPE=""10""><PRODUCTIONORDER NUMBER=""PO-ACTIVE"" STATUS=""ACTIVE"" />", print))
-        Assert.StartsWith("LOG LOT-Reprint employee= ", Assert.Single(Lines("LOG")))
+        Dim log As String = Assert.Single(Lines("LOG"))
+        Assert.StartsWith("LOG LOT-Reprint employee= ", log)
+        Assert.Contains("COMMENT=""torn"" SERIALNUMBER=""PO-ACTIVE""", log)
         Assert.Contains("PRODUCTIONORDER=""PO-ACTIVE""", Output)
     End Sub
 
