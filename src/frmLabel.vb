@@ -195,8 +195,6 @@ Public Class frmLabel
                         m_oErrForm.RaiseError(1500000, "", "")
                         ReloadDefaultTaskGroup()
                     End If
-
-                    Dim rnd1 As Double = CDbl(Rnd())
                 End If
             End If
 
@@ -213,11 +211,7 @@ Public Class frmLabel
         Try
             'Added on 03/24
             Dim i As Integer
-            Dim unitCollection1 As New UnitCollection
-            Dim unitCollection2 As New UnitCollection
-            i = 0
             Dim LabelType As Integer = 0
-            Dim unitCollection3 As New UnitCollection
             Dim serialUnits As UnitCollection
 
             ' Maps settings to a print mode. When PRINTPANELBOARD is off the mode is 4, one label
@@ -435,9 +429,7 @@ Public Class frmLabel
             ' m_Print is set in GetLabelXML. When it is false there is nothing to print, and the
             ' form closes if it has a parent.
             If m_Print Then
-                Dim returnValue As Boolean = PrintLabel()
-
-                If Not returnValue Then
+                If Not PrintLabel() Then
                     m_oErrForm.RaiseError(1000058, "", "")
                     If Not m_LabelFromEbom Then
                         CloseSubForm()
@@ -648,7 +640,7 @@ Public Class frmLabel
     Public Function PrintEbomLabel(ByVal labelFamilyID As Integer) As Boolean
         Try
             Dim nameKey As String = "LabelName"
-            For Each label As String In ListCTOLabelsForUnitAndLabelFamily(Unit.SerialNumber, Long.Parse(CStr(labelFamilyID)))
+            For Each label As String In ListCTOLabelsForUnitAndLabelFamily(Unit.SerialNumber, labelFamilyID)
                 Try
                     'Check the Labels on Ebom live
                     Me.m_PrintInforHT.Add(nameKey, label)
