@@ -128,9 +128,9 @@ Partial Public Class frmReprint
     End Sub
     Private Function DoPrintLabel(ByVal SN As String) As Boolean
         ' Declare the objects used in this function 
-        Dim i As Integer
+        Dim sleepTime As Integer
         Dim matUnit As FlexFlow.MaterialUnit
-        Dim x As Integer
+        Dim copies As Integer
         Dim pkg As FlexFlow.Package
         Dim labelObj As FlexFlow.Label
         Dim unitObj As FlexFlow.Unit
@@ -138,8 +138,6 @@ Partial Public Class frmReprint
         Dim n As Integer
 
         Try
-            x = 1
-            i = 1
             DoPrintLabel = False
             m_LabelXML = ""
 
@@ -156,8 +154,8 @@ Partial Public Class frmReprint
             m_CustomDLLName = txtCustomDLL.Text
             ' The copy count comes from the text box. PrintConfigLabel forces it to "1" when the
             ' panel is hidden and checks it is numeric when shown.
-            x = CInt(txtNoOfLabel.Text)
-            i = GetLabelSleepTime()
+            copies = CInt(txtNoOfLabel.Text)
+            sleepTime = GetLabelSleepTime()
 
 
             'Check which is the label type
@@ -220,14 +218,14 @@ Partial Public Class frmReprint
 
             ' Each copy is sent separately with a pause after it. The function's result is the
             ' result of the last copy sent.
-            For n = 1 To x
+            For n = 1 To copies
                 ' An empty printer choice is passed as "Default".
                 If m_PrinterName = "" Then
                     DoPrintLabel = ffLabelPrinting.PrintRawLabel(m_LabelXML, CBool(m_AddCounter), CBool(m_MoreCarat), "Default", StationMgr.CurrentStation.Description)
                 Else
                     DoPrintLabel = ffLabelPrinting.PrintRawLabel(m_LabelXML, CBool(m_AddCounter), CBool(m_MoreCarat), m_PrinterName, StationMgr.CurrentStation.Description)
                 End If
-                System.Threading.Thread.Sleep(i)
+                System.Threading.Thread.Sleep(sleepTime)
             Next
 
         Catch ex As FFSystem.FFException
@@ -657,7 +655,7 @@ Partial Public Class frmReprint
 
                         'v 1.1 
                         ' set the control for ffLabelPrinting
-                        m_UseCustomDLL = CType(IIf(lvi.SubItems(4).Text = "YES", True, False), Boolean)
+                        m_UseCustomDLL = lvi.SubItems(4).Text = "YES"
                         m_CustomDLLName = lvi.SubItems(5).Text
                         ffLabelPrinting.UseCustomLabelDLL = m_UseCustomDLL
                         ffLabelPrinting.CustomLabelDLLName = m_CustomDLLName
@@ -871,12 +869,10 @@ Partial Public Class frmReprint
             dr = m_ds.Tables(0).Select("PartID= '" & PartID & "' and Deleted='N'")
             If dr.Length > 0 Then
                 For Each lstItem In lvwLabel.Items
-                    'refresh it
-                    dr = Nothing
                     ' Single quotes in the label name are doubled so the DataTable.Select filter
                     ' stays well formed.
                     dr = m_ds.Tables(0).Select("PartID= '" & PartID & "' and Label='" & lstItem.Text.Replace("'", "''") & "' and Deleted='N'")
-                    lstItem.Checked = CType(IIf(dr.Length > 0, True, False), Boolean)
+                    lstItem.Checked = dr.Length > 0
                 Next
                 bFound = True
             End If
