@@ -81,9 +81,9 @@ namespace Label
 
             // The background image is stretched to the same 394 x 590 area as the border
             // rectangle, covering it.
-            Bitmap resetImg = new Bitmap(Resources.certificateColor);
+            Bitmap backgroundImg = new Bitmap(Resources.certificateColor);
 
-            g.DrawImage(resetImg, 0, 0, 394, 590);
+            g.DrawImage(backgroundImg, 0, 0, width, height);
 
             Font font = new Font("微软雅黑", 14, FontStyle.Regular);
             // The "copy" mark is drawn only when CopyFlag is set.
@@ -91,7 +91,7 @@ namespace Label
                 g.DrawString("副本", font, drawBrush, new Point(10, 10));
 
             font.Dispose();
-            resetImg.Dispose();
+            backgroundImg.Dispose();
             drawPen.Dispose();
             drawBrush.Dispose();
         }
@@ -121,14 +121,14 @@ namespace Label
             PrintDocument pd = new PrintDocument();
             pd.PrintPage += new PrintPageEventHandler(pd_PrintPage);
 
-            PrinterSettings.PaperSizeCollection pscers = pd.PrinterSettings.PaperSizes;
-            foreach (System.Drawing.Printing.PaperSize pr in pscers)
+            PrinterSettings.PaperSizeCollection paperSizes = pd.PrinterSettings.PaperSizes;
+            foreach (System.Drawing.Printing.PaperSize paperSize in paperSizes)
             {
                 // If the printer lists no A6 size, the printer's own default paper size stays in
                 // use.
-                if (pr.Kind == PaperKind.A6)
+                if (paperSize.Kind == PaperKind.A6)
                 {
-                    pd.DefaultPageSettings.PaperSize = pr;
+                    pd.DefaultPageSettings.PaperSize = paperSize;
                     break;
                 }
             }
@@ -155,13 +155,13 @@ namespace Label
             // for this overload to work; it is chosen first so that its own paper sizes are searched.
             pd.DefaultPageSettings.PrinterSettings.PrinterName = "Microsoft Print to PDF";
 
-            PrinterSettings.PaperSizeCollection pscers = pd.PrinterSettings.PaperSizes;
-            foreach (System.Drawing.Printing.PaperSize pr in pscers)
+            PrinterSettings.PaperSizeCollection paperSizes = pd.PrinterSettings.PaperSizes;
+            foreach (System.Drawing.Printing.PaperSize paperSize in paperSizes)
             {
                 // If no A5 size is listed, the default paper size of the PDF printer is used.
-                if (pr.Kind == PaperKind.A5)
+                if (paperSize.Kind == PaperKind.A5)
                 {
-                    pd.DefaultPageSettings.PaperSize = pr;
+                    pd.DefaultPageSettings.PaperSize = paperSize;
                     break;
                 }
             }

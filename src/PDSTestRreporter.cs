@@ -461,33 +461,33 @@ namespace Label
             // The loop advances tableY before drawing each point, so this step moves past the last
             // point row, or past the column header row when there are no points.
             tableY += rowNormal;
-            // Despite the name, this 40-unit height is more than rowNormal (33). Two of these rows
-            // make up the 80-unit error/hysteresis block.
-            int halfRowNormal = 40;
+            // Two-line rows are 40 units high, more than rowNormal (33). Two of these rows make up
+            // the 80-unit error/hysteresis block.
+            int rowDoubleLine = 40;
             DrawAdaptiveString(g, "允许误差(mV)\nPermissible error", ffont, new PointF(point1X, tableY),
-                new SizeF(point1Width, halfRowNormal), stringFormat, true, 4);
+                new SizeF(point1Width, rowDoubleLine), stringFormat, true, 4);
             DrawAdaptiveString(g, AllowanceError, nfont, new PointF(point2X, tableY),
-                new SizeF(point2Width, halfRowNormal), stringFormat, true, 10);
+                new SizeF(point2Width, rowDoubleLine), stringFormat, true, 10);
             DrawAdaptiveString(g, "实测最大误差(mV)\nMeasured maximum error", ffont, new PointF(point3X, tableY),
-                new SizeF(point3Width / 2, halfRowNormal), stringFormat, true, 1);
+                new SizeF(point3Width / 2, rowDoubleLine), stringFormat, true, 1);
             DrawAdaptiveString(g, TestedMaxError, nfont, new PointF(point3X + point3Width / 2, tableY),
-                new SizeF(point3Width - point3Width / 2, halfRowNormal), stringFormat, true, 10);
+                new SizeF(point3Width - point3Width / 2, rowDoubleLine), stringFormat, true, 10);
             // The conclusion cells are 80 units high and span both the error row and the
             // hysteresis row. That is why the hysteresis row below draws nothing in column 4.
             DrawAdaptiveString(g, "结论\nConclusion", nfont, new PointF(point4X, tableY),
-                new SizeF(point4Width / 2, halfRowNormal * 2), stringFormat, true, 20);
+                new SizeF(point4Width / 2, rowDoubleLine * 2), stringFormat, true, 20);
             DrawAdaptiveString(g, AccuracyTestResult, nfont, new PointF(point4X + point4Width / 2, tableY),
-                new SizeF(point4Width - point4Width / 2, halfRowNormal * 2), stringFormat, true, 20);
-            tableY += halfRowNormal;
+                new SizeF(point4Width - point4Width / 2, rowDoubleLine * 2), stringFormat, true, 20);
+            tableY += rowDoubleLine;
             DrawAdaptiveString(g, "允许回差(mV)\nPermissible hystersis", ffont, new PointF(point1X, tableY),
-                new SizeF(point1Width, halfRowNormal), stringFormat, true, 4);
+                new SizeF(point1Width, rowDoubleLine), stringFormat, true, 4);
             DrawAdaptiveString(g, AllowanceHysteresisError, nfont, new PointF(point2X, tableY),
-                new SizeF(point2Width, halfRowNormal), stringFormat, true, 10);
+                new SizeF(point2Width, rowDoubleLine), stringFormat, true, 10);
             DrawAdaptiveString(g, "实测最大回差(mV)\nMeasured maximum hystersis", ffont, new PointF(point3X, tableY),
-                new SizeF(point3Width / 2, halfRowNormal), stringFormat, true, 1);
+                new SizeF(point3Width / 2, rowDoubleLine), stringFormat, true, 1);
             DrawAdaptiveString(g, TestedMaxHysteresisError, nfont, new PointF(point3X + point3Width / 2, tableY),
-                new SizeF(point3Width - point3Width / 2, halfRowNormal), stringFormat, true, 10);
-            tableY += halfRowNormal;
+                new SizeF(point3Width - point3Width / 2, rowDoubleLine), stringFormat, true, 10);
+            tableY += rowDoubleLine;
             #endregion
 
             #region 间隔栏
@@ -515,18 +515,18 @@ namespace Label
             int packingAndAccessoryTitleX = tableX + operatorWith + testDateWith + packingAndAccessoryWith + testResultWith;
             int packingAndAccessoryWithX = tableX + operatorWith + testDateWith + packingAndAccessoryWith + testResultWith + inspectorSignatureWith;
             DrawAdaptiveString(g, "操作者\nOperator", ffont, new PointF(operatorTitleX, tableY),
-                new SizeF(operatorWith, halfRowNormal), stringFormat, true, 4);
+                new SizeF(operatorWith, rowDoubleLine), stringFormat, true, 4);
             DrawAdaptiveString(g, Operator, nfont, new PointF(operatorWithX, tableY),
-                new SizeF(testDateWith, halfRowNormal), stringFormat, true, 10);
+                new SizeF(testDateWith, rowDoubleLine), stringFormat, true, 10);
             DrawAdaptiveString(g, "测试日期\nTest date", ffont, new PointF(testDateTitleX, tableY),
-                new SizeF(packingAndAccessoryWith, halfRowNormal), stringFormat, true, 4);
+                new SizeF(packingAndAccessoryWith, rowDoubleLine), stringFormat, true, 4);
             DrawAdaptiveString(g, TestDate, nfont, new PointF(testDateWithX, tableY),
-                new SizeF(testResultWith, halfRowNormal), stringFormat, true, 10);
+                new SizeF(testResultWith, rowDoubleLine), stringFormat, true, 10);
             DrawAdaptiveString(g, "包装及附件检查\nPacking and attachment inspection", ffont, new PointF(packingAndAccessoryTitleX, tableY),
-                new SizeF(inspectorSignatureWith, halfRowNormal), stringFormat, true, rowVerticalTriPosi);
+                new SizeF(inspectorSignatureWith, rowDoubleLine), stringFormat, true, rowVerticalTriPosi);
             DrawAdaptiveString(g, PackingAndAccessory, nfont, new PointF(packingAndAccessoryWithX, tableY),
-                new SizeF(confirmorSignatureWith, halfRowNormal), stringFormat, true, 10);
-            tableY += halfRowNormal;
+                new SizeF(confirmorSignatureWith, rowDoubleLine), stringFormat, true, 10);
+            tableY += rowDoubleLine;
             DrawAdaptiveString(g, "", nfont, new PointF(contractNOTitleX, tableY),
                 new SizeF(itemWith, rowMultiple - rowVerticalPosi), stringFormat, true);
             tableY += rowMultiple - rowVerticalPosi;
