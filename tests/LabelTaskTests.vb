@@ -31,11 +31,14 @@ Public Class LabelTaskTests
         Assert.Single(Lines("CLOSE"))
     End Sub
 
-    <Fact>
-    Public Sub UnitLabelWithoutAUnitRaises1000011()
-        RunLabelTasks("U1", inContext:=False)
+    <Theory>
+    <InlineData("U1", False, "1000011")>
+    <InlineData("U2", True, "1000042")>
+    <InlineData("MU1", False, "1500000")>
+    Public Sub LabelWithoutItsUnitPackageOrMaterialUnitRaisesAndReloads(ByVal serialNumber As String, ByVal inContext As Boolean, ByVal code As String)
+        RunLabelTasks(serialNumber, inContext)
         Assert.Empty(Lines("PRINT"))
-        Assert.StartsWith("MESSAGE 1000011", Assert.Single(Lines("MESSAGE")))
+        Assert.StartsWith("MESSAGE " & code, Assert.Single(Lines("MESSAGE")))
         Assert.Single(Lines("RELOAD"))
     End Sub
 
@@ -114,27 +117,12 @@ Public Class LabelTaskTests
     End Sub
 
     <Fact>
-    Public Sub PackageLabelWithoutAPackageRaises1000042()
-        RunLabelTasks("U2")
-        Assert.Empty(Lines("PRINT"))
-        Assert.StartsWith("MESSAGE 1000042", Assert.Single(Lines("MESSAGE")))
-        Assert.Single(Lines("RELOAD"))
-    End Sub
-
-    <Fact>
     Public Sub MaterialUnitLabelPrintsForTheMaterialUnitInContext()
         Environment.SetEnvironmentVariable("FLEXFLOW_STATION", "ST-MAT")
         RunLabelTasks("MU1")
         Dim print As String = Assert.Single(Lines("PRINT"))
         Assert.StartsWith("PRINT printer=PRN-MAT station=ST-MAT addCounter=False moreCarat=True ", print)
         Assert.Contains("<LABEL NAME=""MAT-LBL"" TYPE=""8""><MATERIALUNIT SERIALNUMBER=""MU1"">", print)
-    End Sub
-
-    <Fact>
-    Public Sub MaterialUnitLabelWithoutAMaterialUnitRaises1500000()
-        RunLabelTasks("MU1", inContext:=False)
-        Assert.Empty(Lines("PRINT"))
-        Assert.StartsWith("MESSAGE 1500000", Assert.Single(Lines("MESSAGE")))
     End Sub
 
     <Theory>
