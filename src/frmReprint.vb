@@ -1053,7 +1053,7 @@ Partial Public Class frmReprint
                 m_IsProcessManufacturing = False
 
                 If m_IsPOLabel Then
-                    po = ProductionOrderMgr.GetProductionOrder(txtSN.Text.Trim)
+                    po = ProductionOrderMgr.GetProductionOrder(serialNumber)
                     If Not po Is Nothing Then
                         ' verify whether it is processmanu PO
                         CheckProcessManufacturingPO(po.ID)
